@@ -1,0 +1,16 @@
+Public Class 引当金入力
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        ' 確定せず閉じる
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' CLng throws on empty or non-numeric text; decimals round to even, so "2.5" stores 2.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' 引当金を確定
+        Form1.会計情報(3) = CLng(tx_3.Text)    ' 繰延維持補修引当金
+        Form1.会計情報(4) = CLng(tx_4.Text)    ' 不足維持補修引当金
+        Me.Close()
+    End Sub
+End Class
