@@ -68,6 +68,7 @@ Public Class Form1
         bl_2 = False
         bl_3 = False
         bl_out = False
+        bl_first = True
 
         dt費用 = New DataTable("費用情報")
         dt分布 = New DataTable("部材分布情報")
@@ -350,7 +351,7 @@ Public Class Form1
         Next j
 
         For j = 0 To 部材種別数
-            相対費用(j, 健全度(j)) = 相対費用(j, k) + 相対費用(k, 回復水準(j, 健全度(j) - 1)) - 平均費用(j)
+            相対費用(j, 健全度(j)) = 相対費用(j, 健全度(j)) + 相対費用(j, 回復水準(j, 健全度(j)) - 1) - 平均費用(j)
         Next
 
         '期首部材分布、期末対象分布、期末実施分布、期末未実施分布
