@@ -105,6 +105,7 @@ Public Class OleDbDataAdapter
         Dim dt As New DataTable(srcTable)
         Dim head As IRow
         Dim c As ICell
+        Dim r As DataRow
         Dim i, j As Integer
         Dim 数値 As Boolean
 
@@ -129,7 +130,7 @@ Public Class OleDbDataAdapter
         Next j
 
         For i = 1 To sheet.LastRowNum
-            Dim r As DataRow = dt.NewRow
+            r = dt.NewRow
             For j = 0 To dt.Columns.Count - 1
                 c = sheet.GetRow(i).GetCell(j)
                 If c Is Nothing OrElse c.CellType = CellType.Blank Then
