@@ -46,6 +46,7 @@ Public Class OleDbCommand
     ' HDR=Yes: 1 行目が列名
     Public Function ExecuteNonQuery() As Integer
         Dim ファイル As String = Connection.ファイル名()
+        Dim 名前 As String = 表名()
         Dim book As HSSFWorkbook
         Dim sheet As ISheet
         Dim row As IRow
@@ -59,13 +60,13 @@ Public Class OleDbCommand
         Else
             book = New HSSFWorkbook
         End If
-        sheet = book.GetSheet(表名())
+        sheet = book.GetSheet(名前)
 
         If Regex.IsMatch(CommandText, "^\s*Create\s+Table", RegexOptions.IgnoreCase) Then
             If Not sheet Is Nothing Then
-                Throw New InvalidOperationException("Table '" & 表名() & "' already exists.")
+                Throw New InvalidOperationException("Table '" & 名前 & "' already exists.")
             End If
-            sheet = book.CreateSheet(表名())
+            sheet = book.CreateSheet(名前)
             row = sheet.CreateRow(0)
             ' 列定義 "(...)" の中の [列名]
             For Each m In Regex.Matches(CommandText.Substring(CommandText.IndexOf("(")), "\[([^\]]*)\]")
@@ -74,7 +75,7 @@ Public Class OleDbCommand
             Next
         ElseIf Regex.IsMatch(CommandText, "^\s*Insert\s+Into", RegexOptions.IgnoreCase) Then
             If sheet Is Nothing Then
-                Throw New InvalidOperationException("The table '" & 表名() & "' does not exist.")
+                Throw New InvalidOperationException("The table '" & 名前 & "' does not exist.")
             End If
             row = sheet.CreateRow(sheet.LastRowNum + 1)
             For i = 0 To Parameters.Count - 1
@@ -108,13 +109,14 @@ Public Class OleDbDataAdapter
         Dim r As DataRow
         Dim i, j As Integer
         Dim 数値 As Boolean
+        Dim 名前 As String = SelectCommand.表名()
 
         Using fs As New FileStream(SelectCommand.Connection.ファイル名(), FileMode.Open, FileAccess.Read)
             book = New HSSFWorkbook(fs)
         End Using
-        sheet = book.GetSheet(SelectCommand.表名())
+        sheet = book.GetSheet(名前)
         If sheet Is Nothing Then
-            Throw New InvalidOperationException("'" & SelectCommand.表名() & "' is not a valid name.")
+            Throw New InvalidOperationException("'" & 名前 & "' is not a valid name.")
         End If
 
         head = sheet.GetRow(0)
