@@ -163,7 +163,11 @@ Public Class Form1
     End Sub
 
     Private Sub bt_out_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_out.Click
-        結果出力()
+        bl = True
+        結果出力(bl)
+        If bl = False Then
+            Exit Sub
+        End If
         bl_out = True
     End Sub
 
@@ -251,6 +255,9 @@ Public Class Form1
             da.Fill(ds, "費用情報")
         Catch EX As Exception
             er_xls = EX.Message
+            MessageBox.Show(er_xls)
+            bl = False
+            Exit Sub
         End Try
         dv費用 = New DataView
         dv費用.Table = ds.Tables(0)
@@ -284,6 +291,9 @@ Public Class Form1
             da.Fill(ds, "部材分布情報")
         Catch EX As Exception
             er_xls = EX.Message
+            MessageBox.Show(er_xls)
+            bl = False
+            Exit Sub
         End Try
         dv分布 = New DataView
         dv分布.Table = ds.Tables(1)
@@ -462,7 +472,7 @@ Public Class Form1
         ds.Tables.Add(dt結果)
     End Sub
 
-    Private Sub 結果出力()
+    Private Sub 結果出力(ByRef bl As Boolean)
 
         Dim cn As New OleDbConnection
         Dim da As New OleDbDataAdapter
@@ -478,6 +488,7 @@ Public Class Form1
             .Filter = "Microsoft Excel ブック (*.xls)|*.xls"
             .InitialDirectory = current_dir
             If .ShowDialog() = DialogResult.Cancel Then
+                bl = False
                 Exit Sub
             End If
             Try
@@ -487,6 +498,7 @@ Public Class Form1
                 Call DataModule.xls_from_table_adding_sheet(.FileName, ds_arr, dt_name, 1)
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
+                bl = False
                 Exit Sub
             End Try
 

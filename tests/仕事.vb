@@ -22,6 +22,10 @@ Public Class 仕事
         Assert.Null(f.dg.DataSource)
         Assert.False(f.bt_2.Enabled)
 
+        ' 読めないブック: 誤りが表示され、読み込み直せる
+        押す(f.bt_1, ファイル(壊れたブック()), ボタン("OK"))
+        Assert.False(f.bt_2.Enabled)
+
         押す(f.bt_1, ファイル(費用ブック))
         Assert.Equal("費用情報", 表示中(f).TableName)
         Assert.Equal(7, 表示中(f).Rows.Count)
@@ -31,7 +35,13 @@ Public Class 仕事
     End Sub
 
     <Fact> Public Sub 部材分布情報読込()
-        Dim f As Form1 = 読込済()
+        Dim f As New Form1
+        f.Show()
+        押す(f.bt_1, ファイル(費用ブック))
+        押す(f.bt_2, ファイル(壊れたブック()), ボタン("OK"))
+        Assert.False(f.bt_3.Enabled)
+
+        押す(f.bt_2, ファイル(分布ブック))
         Assert.Equal("部材分布情報", 表示中(f).TableName)
         Assert.Equal("10 6 3 1 8 4 2", 列(f, "期首"))
         Assert.True(f.bt_3.Enabled)
@@ -51,7 +61,8 @@ Public Class 仕事
 
     <Fact> Public Sub 計算_引当金入力()
         Dim f As Form1 = 読込済()
-        押す(f.bt_3, ボタン("Yes"), 引当金("100", "50"))
+        ' 空の額は断られ、入力し直せる
+        押す(f.bt_3, ボタン("Yes"), 引当金("", "50"), ボタン("OK"), 引当金("100", "50"))
         Assert.Equal("16200 3100 995 100 50", 列(f, "期首会計情報"))
         Assert.Equal("16200 3100 995 2650 1045", 列(f, "期末会計情報"))
         f.Close()
@@ -97,6 +108,8 @@ Public Class 仕事
     <Fact> Public Sub 終了()
         Dim f As Form1 = 読込済()
         押す(f.bt_3, ボタン("No"))
+        ' 出力を取り消したので、保存されていない旨が出る
+        押す(f.bt_out, ボタン("Cancel"))
         押す(f.bt_3, ボタン("Cancel"))
         Assert.True(f.Visible)
         押す(f.bt_3, ボタン("OK"), ボタン("Cancel"))

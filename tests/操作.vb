@@ -34,6 +34,13 @@ Friend Module 操作
         Return Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".xls")
     End Function
 
+    ' 名前だけ .xls で、ブックとして読めないファイル
+    Friend Function 壊れたブック() As String
+        Dim 名前 As String = 新しいファイル()
+        File.WriteAllText(名前, "ブックではない")
+        Return 名前
+    End Function
+
     ' 開くダイアログへの応答を順に積んでからボタンを押し、応答がすべて使われたことを確かめる
     Friend Sub 押す(ByVal bt As Button, ByVal ParamArray 応答() As Action(Of Form))
         Dim a As Action(Of Form)
