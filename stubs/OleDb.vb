@@ -10,17 +10,33 @@ Imports NPOI.SS.UserModel
 
 Public Class OleDbConnection
     Public ConnectionString As String
+    ' 開いている間のブック: Open で読み、コマンドが書き換え、書き換えがあれば Close でファイルに書く
+    Friend book As HSSFWorkbook
+    Friend 書換 As Boolean
 
     ' Data Source= のファイル
     Friend Function ファイル名() As String
         Return Regex.Match(ConnectionString, "Data Source=([^;]*)").Groups(1).Value
     End Function
 
-    ' 各コマンドがファイルを開いて閉じるので、接続の開閉ですることはない
     Public Sub Open()
+        If File.Exists(ファイル名()) Then
+            Using fs As New FileStream(ファイル名(), FileMode.Open, FileAccess.Read)
+                book = New HSSFWorkbook(fs)
+            End Using
+        Else
+            book = New HSSFWorkbook
+        End If
+        書換 = False
     End Sub
 
     Public Sub Close()
+        If Not 書換 Then
+            Exit Sub
+        End If
+        Using fs As New FileStream(ファイル名(), FileMode.Create, FileAccess.Write)
+            book.Write(fs)
+        End Using
     End Sub
 End Class
 
@@ -43,23 +59,15 @@ Public Class OleDbCommand
         Return Regex.Match(CommandText, "\[([^\]]*?)\$?\]").Groups(1).Value
     End Function
 
-    ' HDR=Yes: 1 行目が列名
+    ' 開いた接続のブックに対して実行する。HDR=Yes: 1 行目が列名
     Public Function ExecuteNonQuery() As Integer
-        Dim ファイル As String = Connection.ファイル名()
+        Dim book As HSSFWorkbook = Connection.book
         Dim 名前 As String = 表名()
-        Dim book As HSSFWorkbook
         Dim sheet As ISheet
         Dim row As IRow
         Dim m As Match
         Dim i As Integer
 
-        If File.Exists(ファイル) Then
-            Using fs As New FileStream(ファイル, FileMode.Open, FileAccess.Read)
-                book = New HSSFWorkbook(fs)
-            End Using
-        Else
-            book = New HSSFWorkbook
-        End If
         sheet = book.GetSheet(名前)
 
         If Regex.IsMatch(CommandText, "^\s*Create\s+Table", RegexOptions.IgnoreCase) Then
@@ -88,10 +96,7 @@ Public Class OleDbCommand
         Else
             Throw New NotSupportedException(CommandText)
         End If
-
-        Using fs As New FileStream(ファイル, FileMode.Create, FileAccess.Write)
-            book.Write(fs)
-        End Using
+        Connection.書換 = True
         Return 1
     End Function
 End Class
