@@ -108,8 +108,6 @@ Public Class Form1
 
     Private Sub bt_3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_3.Click
 
-        Dim myValue As Boolean = True
-
         ' The first click runs the calculation once; every later click acts as the exit button, so
         ' the accumulators are never summed twice.
         Select Case bl_3
@@ -133,7 +131,7 @@ Public Class Form1
                 user()
                 表示()
 
-            Case myValue
+            Case True
                 If bl_out = False Then
                     Dim ret As DialogResult = MessageBox.Show( _
                         "計算結果が保存されていませんがよろしいですか？", _
@@ -226,7 +224,7 @@ Public Class Form1
         Dim cn As New OleDbConnection
         Dim da As New OleDbDataAdapter
         Dim cm As New OleDbCommand
-        Dim current_dir As String, Read_File As String, er_xls As String = ""
+        Dim current_dir As String, Read_File As String
         current_dir = Directory.GetCurrentDirectory
         With OpenFileDialog1
             .Filter = "Microsoft Excel ブック (*.xls)|*.xls"
@@ -254,8 +252,7 @@ Public Class Form1
             da.SelectCommand = cm
             da.Fill(ds, "費用情報")
         Catch EX As Exception
-            er_xls = EX.Message
-            MessageBox.Show(er_xls)
+            MessageBox.Show(EX.Message)
             bl = False
             Exit Sub
         End Try
@@ -267,7 +264,7 @@ Public Class Form1
         Dim cn As New OleDbConnection
         Dim da As New OleDbDataAdapter
         Dim cm As New OleDbCommand
-        Dim current_dir As String, Read_File As String, er_xls As String = ""
+        Dim current_dir As String, Read_File As String
         current_dir = Directory.GetCurrentDirectory
         With OpenFileDialog1
             .Filter = "Microsoft Excel ブック (*.xls)|*.xls"
@@ -290,8 +287,7 @@ Public Class Form1
             da.SelectCommand = cm
             da.Fill(ds, "部材分布情報")
         Catch EX As Exception
-            er_xls = EX.Message
-            MessageBox.Show(er_xls)
+            MessageBox.Show(EX.Message)
             bl = False
             Exit Sub
         End Try
@@ -314,8 +310,7 @@ Public Class Form1
 
         ReDim 部材名(部材種別数)
         For i = 0 To 部材種別数
-            key = dv費用.Item(i).Item(0)
-            部材名(i) = key
+            部材名(i) = dv費用.Item(i).Item(0)
         Next
 
         '健全度
@@ -473,10 +468,6 @@ Public Class Form1
     End Sub
 
     Private Sub 結果出力(ByRef bl As Boolean)
-
-        Dim cn As New OleDbConnection
-        Dim da As New OleDbDataAdapter
-        Dim cm As New OleDbCommand
 
         Dim ds_arr(0) As DataTable
         Dim dt_name(0) As String
