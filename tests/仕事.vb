@@ -3,7 +3,7 @@ Imports Recording_Account
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' ../shared/jobs.md の仕事ごとに一つ、Form1 のボタンを押して確かめる
+' 利用者の仕事ごとに一つ、Form1 のボタンを押して確かめる
 Public Class 仕事
 
     <Fact> Public Sub 起動()

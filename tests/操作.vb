@@ -8,7 +8,7 @@ Friend Module 操作
     Private 応答済 As Form
     Private 予期せぬダイアログ As String
 
-    ' 例の入力ブック (../shared/jobs.md の worked example)
+    ' 例の入力ブック
     Friend ReadOnly 費用ブック As String = ブック("部材名 健全度 補修工法 補修単価 費用 回復水準", _
         "床版 1 点検 0 120 1/床版 2 表面被覆 40 30 1/床版 3 断面修復 150 90 1/床版 4 打替え 600 600 1/" & _
         "支承 1 点検 0 50 1/支承 2 防錆 20 25 1/支承 3 取替え 300 300 2")
