@@ -74,7 +74,7 @@ Public Class Form1
         dt分布 = New DataTable("部材分布情報")
         dt結果 = New DataTable("会計情報")
 
-        user()
+        ボタン設定()
         bt_2.Enabled = False
     End Sub
 
@@ -88,7 +88,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        user()
+        ボタン設定()
         表示()
     End Sub
 
@@ -102,7 +102,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        user()
+        ボタン設定()
         表示()
     End Sub
 
@@ -128,7 +128,7 @@ Public Class Form1
                 bl_3 = True
                 rb_3.Checked = True
 
-                user()
+                ボタン設定()
                 表示()
 
             Case True
@@ -169,7 +169,7 @@ Public Class Form1
         bl_out = True
     End Sub
 
-    Private Sub user()
+    Private Sub ボタン設定()
         rb_1.Enabled = bl_1
         rb_2.Enabled = bl_2
         rb_3.Enabled = bl_3
